@@ -1,0 +1,21 @@
+using System;
+using System.IO;
+
+
+namespace LicenseHelper
+{
+    public static class License
+    {
+        /// <summary>
+        /// Base64 text of the PDF library license, read through LStream.
+        /// </summary>
+        public const string Key = @"<BASE64_PDF_LICENSE_PLACEHOLDER>";
+        public const string Key2 = @"<BASE64_WORDS_LICENSE_PLACEHOLDER>";
+
+        /// <summary>
+        /// The streams are built when the class is first used, and each is read once at startup.
+        /// </summary>
+        public static Stream LStream = new MemoryStream(Convert.FromBase64String(Key));
+        public static Stream LStream2 = new MemoryStream(Convert.FromBase64String(Key2));
+    }
+}
