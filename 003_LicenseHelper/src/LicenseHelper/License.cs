@@ -13,5 +13,12 @@ namespace LicenseHelper
         /// </summary>
         public static System.IO.Stream LStream = new System.IO.MemoryStream(
             System.Convert.FromBase64String(Key));
+
+        // Without a static constructor the runtime may build the streams before the caller's
+        // method starts, so that a bad key escapes the caller's try; with it they are built
+        // at first use.
+        static License()
+        {
+        }
     }
 }

@@ -17,5 +17,12 @@ namespace LicenseHelper
         /// </summary>
         public static Stream LStream = new MemoryStream(Convert.FromBase64String(Key));
         public static Stream LStream2 = new MemoryStream(Convert.FromBase64String(Key2));
+
+        // Without a static constructor the runtime may build the streams before the caller's
+        // method starts, so that a bad key escapes the caller's try; with it they are built
+        // at first use.
+        static License()
+        {
+        }
     }
 }
