@@ -8,11 +8,6 @@ namespace XPSToPDF
     {
         public static int Main(string[] args)
         {
-            int rc = 0;
-            string sInFile = "";
-            string sOutFile = "";
-
-
             try
             {
                 Aspose.Pdf.License l = new Aspose.Pdf.License();
@@ -26,6 +21,19 @@ namespace XPSToPDF
                 // cannot tell the two apart.
                 return 0;
             }
+
+            return Run(args);
+        }
+
+        /// <summary>
+        /// The conversion that Main runs once the licence is applied.
+        /// </summary>
+        public static int Run(string[] args)
+        {
+            int rc = 0;
+            string sInFile = "";
+            string sOutFile = "";
+
 
             rc = 0;
             Console.WriteLine("XPSToPDF v1.00 -= Contoso Labs =-\r\n");
