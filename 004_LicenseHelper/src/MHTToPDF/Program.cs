@@ -47,6 +47,14 @@ namespace MHTToPDF
                 return 0;
             }
 
+            return Run(args);
+        }
+
+        /// <summary>
+        /// The conversion that Main runs once both licenses are applied.
+        /// </summary>
+        public static int Run(string[] args)
+        {
             int retval = 0;
             Console.WriteLine("MHTToPDF v1.00 -= Contoso Labs =-\r\n");
             string sourcefile = "";
@@ -54,8 +62,8 @@ namespace MHTToPDF
             int argcount = args.Length;
             if (argcount > 0) sourcefile = args[0];
             if (argcount > 1) destfile = args[1];
-            sourcefile.Replace("\"", "");
-            destfile.Replace("\"", "");
+            sourcefile = sourcefile.Replace("\"", "");
+            destfile = destfile.Replace("\"", "");
 
             // With either path missing, nothing is converted and the method returns 0.
             if ( (sourcefile != "") && (destfile != "") )
