@@ -98,7 +98,7 @@ namespace EModelView
         /// connection point is released, and both fields are nulled so that a later add calls
         /// Init again. Called by Dispose.
         /// </summary>
-        private void Finalize()
+        private void Disconnect()
         {
             lock (this)
             {

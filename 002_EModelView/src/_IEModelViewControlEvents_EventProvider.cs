@@ -26,14 +26,13 @@ namespace EModelView
 
         #region IDisposable
         /// <summary>
-        /// Runs Finalize directly, then tells the GC not to run it again for this object. Calling
-        /// Dispose does not also leave finalization pending.
+        /// Runs Disconnect, then tells the GC not to finalize this object. Calling Dispose does
+        /// not also leave finalization pending.
         /// </summary>
         public void Dispose()
         {
-            this.Finalize();
-            // This must follow Finalize. If Finalize throws, this line is never reached and the
-            // object stays registered for finalization.
+            this.Disconnect();
+            // This must follow Disconnect. If Disconnect throws, this line is never reached.
             GC.SuppressFinalize(this);
         }
         #endregion
