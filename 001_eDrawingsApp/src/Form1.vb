@@ -113,6 +113,8 @@ Public Class Form1
             Thread.Sleep(10)
 
         Loop While (docLoaded = 0 And count < 6000)
+        ' No load event within the wait is a failed load.
+        If (docLoaded = 0) Then theExitCode = -2
         If (docLoaded = 1) Then
             AxEModelViewControl1.SetPageSetupOptions(orientation, paperSize, 0, 0, 1, paperSource, szPrinter, 0, 0, 0, 0)
             Dim bBlackWhite1 As Boolean
