@@ -68,15 +68,13 @@ namespace MHTToPDF
             // With either path missing, nothing is converted and the method returns 0.
             if ( (sourcefile != "") && (destfile != "") )
             {
-                string tmpmht = sourcefile;
-                string tmppdf = destfile;
                 Aspose.Pdf.MhtLoadOptions lo = new Aspose.Pdf.MhtLoadOptions();
                 retval = 1;
 
                 try
                 {
                     //--- first we need to find out the size of the document ---
-                    Aspose.Words.Document doc0 = new Aspose.Words.Document(tmpmht);
+                    Aspose.Words.Document doc0 = new Aspose.Words.Document(sourcefile);
                     Aspose.Words.Saving.PdfSaveOptions option = new Aspose.Words.Saving.PdfSaveOptions();
 
                     Console.WriteLine("height: " + doc0.GetPageInfo(0).HeightInPoints);
@@ -102,87 +100,87 @@ namespace MHTToPDF
                     // 612 points is the starting page width, so the page is only ever widened,
                     // never narrowed below it.
                     int PageWidth = 612;
-                    int monitor_old = 0;
+                    int tableIndex = 0;
 
                     bool tables_found = false;
 
                     //outer loop
-                    while (monitor_old >= 0)
+                    while (tableIndex >= 0)
                     {
-                        // The search starts at monitor_old + 1, so a match at offset 0 is never
+                        // The search starts at tableIndex + 1, so a match at offset 0 is never
                         // found; the loop ends once IndexOf returns -1.
-                        monitor_old = instring.IndexOf("<table", monitor_old + 1);
+                        tableIndex = instring.IndexOf("<table", tableIndex + 1);
                         
-                        if (monitor_old >= 0)
+                        if (tableIndex >= 0)
                         {
                             tables_found = true;  //if we dont find any tables then dont bother 
                         }
 
                     }
 
-                    int monitor2 = 0;
+                    int widthIndex = 0;
                     if (tables_found)
                     {
                         
-                        while (monitor2 >= 0)
+                        while (widthIndex >= 0)
                         {
                             // In the quoted-printable MHTML body "=" is encoded as "=3d", so this
                             // pattern matches width attributes written in that form.
-                            monitor2 = instring.IndexOf("width=3d", monitor2 + 1);
-                            string st = instring.Substring(monitor2 + 8, 7).Replace("\\","").Replace("\"","");
-                            string buf1 = "";
+                            widthIndex = instring.IndexOf("width=3d", widthIndex + 1);
+                            string st = instring.Substring(widthIndex + 8, 7).Replace("\\","").Replace("\"","");
+                            string digits = "";
 
                             // Collects leading digits and stops at the first printable non-digit;
                             // control characters are skipped. From "640px;" the result is 640.
-                            foreach (char i in st)
+                            foreach (char c in st)
                             {
-                                if ((i >= '0') && (i <= '9'))
+                                if ((c >= '0') && (c <= '9'))
                                 {
-                                    buf1 += i.ToString();
+                                    digits += c.ToString();
                                 }
-                                else if (i >= ' ')
+                                else if (c >= ' ')
                                 {
                                     break;
                                 }
                             }
 
-                            int ifinal = 0;
+                            int width = 0;
                             // If the text has no digits, TryParse fails and leaves 0, which never
                             // widens the page.
-                            int.TryParse(buf1, out ifinal);
-                            if (ifinal > PageWidth)
+                            int.TryParse(digits, out width);
+                            if (width > PageWidth)
                             {
-                                PageWidth = ifinal;
+                                PageWidth = width;
                             }
 
                         }
 
-                        monitor2 = 0;
-                        while (monitor2 >= 0)
+                        widthIndex = 0;
+                        while (widthIndex >= 0)
                         {
                             // Second pass over unencoded "width=" forms, which also takes in any
                             // "width=3d" hit by reading its leading "3".
-                            monitor2 = instring.IndexOf("width=", monitor2 + 1);
-                            string st = instring.Substring(monitor2 + 6, 7).Replace("\\", "");
-                            string buf1 = "";
+                            widthIndex = instring.IndexOf("width=", widthIndex + 1);
+                            string st = instring.Substring(widthIndex + 6, 7).Replace("\\", "");
+                            string digits = "";
 
-                            foreach (char i in st)
+                            foreach (char c in st)
                             {
-                                if ((i >= '0') && (i <= '9'))
+                                if ((c >= '0') && (c <= '9'))
                                 {
-                                    buf1 += i.ToString();
+                                    digits += c.ToString();
                                 }
-                                else if (i >= ' ')
+                                else if (c >= ' ')
                                 {
                                     break;
                                 }
                             }
 
-                            int ifinal = 0;
-                            int.TryParse(buf1, out ifinal);
-                            if (ifinal > PageWidth)
+                            int width = 0;
+                            int.TryParse(digits, out width);
+                            if (width > PageWidth)
                             {
-                                PageWidth = ifinal;
+                                PageWidth = width;
                             }
 
                         }
@@ -218,12 +216,11 @@ namespace MHTToPDF
                     doc0.Save(stream, Aspose.Words.SaveFormat.Pdf);
 
                     //---
-                    doc0.Save(tmppdf, option);
+                    doc0.Save(destfile, option);
                 }
                 catch (Exception ex)
                 {
-                    string r = ex.Message;
-                    Console.WriteLine("error: " + r + "\n");
+                    Console.WriteLine("error: " + ex.Message + "\n");
                     retval = -1;
                 }
 

@@ -34,11 +34,7 @@ namespace XPSToPDF
             string sInFile = "";
             string sOutFile = "";
 
-
-            rc = 0;
             Console.WriteLine("XPSToPDF v1.00 -= Contoso Labs =-\r\n");
-            sInFile = "";
-            sOutFile = "";
 
             int argc = args.Length;
             sInFile = argc > 0 ? args[0] : "";
@@ -52,25 +48,20 @@ namespace XPSToPDF
             // Both paths are required. If either is empty, nothing is converted and 0 is returned.
             if (sInFile != "" && sOutFile != "")
             {
-
-                string sIn = sInFile;
-                string sOut = sOutFile;
-
                 // Success is assumed up front. The catch lowers it to -1, so "Ok" is printed only
                 // after loading, reading the page size and saving all succeed.
                 rc = 1;
                 try
                 {
                     LoadOptions loadOption = new XpsLoadOptions();
-                    Document document = new Document(sIn, loadOption);
+                    Document document = new Document(sInFile, loadOption);
                     Console.WriteLine("height: " + document.PageInfo.Height);
                     Console.WriteLine("width: " + document.PageInfo.Width);
-                    document.Save(sOut);
+                    document.Save(sOutFile);
                 }
                 catch (Exception ex)
                 {
-                    var msg = ex.Message;
-                    Console.WriteLine("error: " + msg + "\n");
+                    Console.WriteLine("error: " + ex.Message + "\n");
                     rc = -1;
                 }
                 if (rc == 1) Console.WriteLine("Ok\n");
