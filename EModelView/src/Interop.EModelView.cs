@@ -62,7 +62,6 @@ namespace EModelView
             this.m_OnNamedViewDelegate = null;
             this.m_OnPrevNextPlayStartDelegate = null;
             this.m_OnPrevNextPlayStopDelegate = null;
-            return;
         }
 
         /// <summary>
@@ -78,7 +77,6 @@ namespace EModelView
             {
                 this.m_OnComponentSelectionNotifyDelegate(a, b, c);
             }
-            return;
         }
 
         public void OnComponentMouseOverNotify(string a, int b, int c)
@@ -87,7 +85,6 @@ namespace EModelView
             {
                 this.m_OnComponentMouseOverNotifyDelegate(a, b, c);
             }
-            return;
         }
 
         public void OnFinishedLoadingDocument(string a)
@@ -96,7 +93,6 @@ namespace EModelView
             {
                 this.m_OnFinishedLoadingDocumentDelegate(a);
             }
-            return;
         }
 
         public void OnFinishedSavingDocument()
@@ -105,7 +101,6 @@ namespace EModelView
             {
                 this.m_OnFinishedSavingDocumentDelegate();
             }
-            return;
         }
 
         /// <summary>
@@ -118,7 +113,6 @@ namespace EModelView
             {
                 this.m_OnFailedLoadingDocumentDelegate(a, b, c);
             }
-            return;
         }
 
         /// <summary>
@@ -131,7 +125,6 @@ namespace EModelView
             {
                 this.m_OnFailedSavingDocumentDelegate(a, b, c);
             }
-            return;
         }
 
         public void OnFinishedPrintingDocument(string a)
@@ -140,7 +133,6 @@ namespace EModelView
             {
                 this.m_OnFinishedPrintingDocumentDelegate(a);
             }
-            return;
         }
 
         public void OnFailedPrintingDocument(string a)
@@ -149,7 +141,6 @@ namespace EModelView
             {
                 this.m_OnFailedPrintingDocumentDelegate(a);
             }
-            return;
         }
 
         public void OnAnimationsChanged()
@@ -158,7 +149,6 @@ namespace EModelView
             {
                 this.m_OnAnimationsChangedDelegate();
             }
-            return;
         }
 
         /// <summary>
@@ -172,7 +162,6 @@ namespace EModelView
             {
                 this.m_OnComponentSelectionNotify2Delegate(a, b, c, d);
             }
-            return;
         }
 
         /// <summary>
@@ -185,7 +174,6 @@ namespace EModelView
             {
                 this.m_OnComponentMouseOverNotify2Delegate(a, b, c, d);
             }
-            return;
         }
 
         public void OnStartedAnimation()
@@ -194,7 +182,6 @@ namespace EModelView
             {
                 this.m_OnStartedAnimationDelegate();
             }
-            return;
         }
 
         public void OnFinishedAnimation()
@@ -203,7 +190,6 @@ namespace EModelView
             {
                 this.m_OnFinishedAnimationDelegate();
             }
-            return;
         }
 
         public void OnCameraChangeFinished()
@@ -212,7 +198,6 @@ namespace EModelView
             {
                 this.m_OnCameraChangeFinishedDelegate();
             }
-            return;
         }
 
         /// <summary>
@@ -224,7 +209,6 @@ namespace EModelView
             {
                 this.m_OnNamedViewDelegate(a);
             }
-            return;
         }
 
         public void OnPrevNextPlayStart()
@@ -233,7 +217,6 @@ namespace EModelView
             {
                 this.m_OnPrevNextPlayStartDelegate();
             }
-            return;
         }
 
         public void OnPrevNextPlayStop()
@@ -242,7 +225,6 @@ namespace EModelView
             {
                 this.m_OnPrevNextPlayStopDelegate();
             }
-            return;
         }
     }
 }

@@ -58,11 +58,11 @@ namespace EModelView
             System.Runtime.InteropServices.ComTypes.IConnectionPoint pLocalConnectionPoint = null;
             // This is the IID of the outgoing event interface. It must match what the source's
             // container exposes, or FindConnectionPoint throws.
-            Guid guidEvent = new Guid(0xf0b6ff44, 0xa311, 0x419b, 0x92, 0x2e, 0x00, 0x9b, 0x12, 0x58, 0xbb, 0x34);
+            Guid guidEvent = typeof(_IEModelViewControlEvents).GUID;
             // If this throws, both fields stay null and the add accessor fails before creating a
             // sink. A later add retries the lookup.
             m_ConnectionPointContainer.FindConnectionPoint(ref guidEvent, out pLocalConnectionPoint);
-            m_ConnectionPoint = (System.Runtime.InteropServices.ComTypes.IConnectionPoint)pLocalConnectionPoint;
+            m_ConnectionPoint = pLocalConnectionPoint;
             // Created only here, after the connection point is set, so any caller that finds
             // m_ConnectionPoint non-null can use the list.
             m_aEventSinkHelpers = new System.Collections.ArrayList();
