@@ -87,11 +87,11 @@ namespace EModelView
             }
         }
 
-        public void OnFinishedLoadingDocument(string a)
+        public void OnFinishedLoadingDocument(string fileName)
         {
             if (this.m_OnFinishedLoadingDocumentDelegate != null)
             {
-                this.m_OnFinishedLoadingDocumentDelegate(a);
+                this.m_OnFinishedLoadingDocumentDelegate(fileName);
             }
         }
 
@@ -107,11 +107,11 @@ namespace EModelView
         /// Loading failures pass a string, an int and a string, and they go only to this delegate.
         /// The successful-load handler is not called.
         /// </summary>
-        public void OnFailedLoadingDocument(string a, int b, string c)
+        public void OnFailedLoadingDocument(string fileName, int errorCode, string errorString)
         {
             if (this.m_OnFailedLoadingDocumentDelegate != null)
             {
-                this.m_OnFailedLoadingDocumentDelegate(a, b, c);
+                this.m_OnFailedLoadingDocumentDelegate(fileName, errorCode, errorString);
             }
         }
 
@@ -127,19 +127,19 @@ namespace EModelView
             }
         }
 
-        public void OnFinishedPrintingDocument(string a)
+        public void OnFinishedPrintingDocument(string printJobName)
         {
             if (this.m_OnFinishedPrintingDocumentDelegate != null)
             {
-                this.m_OnFinishedPrintingDocumentDelegate(a);
+                this.m_OnFinishedPrintingDocumentDelegate(printJobName);
             }
         }
 
-        public void OnFailedPrintingDocument(string a)
+        public void OnFailedPrintingDocument(string printJobName)
         {
             if (this.m_OnFailedPrintingDocumentDelegate != null)
             {
-                this.m_OnFailedPrintingDocumentDelegate(a);
+                this.m_OnFailedPrintingDocumentDelegate(printJobName);
             }
         }
 

@@ -13,12 +13,12 @@ namespace EModelView
     {
         void OnComponentSelectionNotify(string a, int b, int c);
         void OnComponentMouseOverNotify(string a, int b, int c);
-        void OnFinishedLoadingDocument(string a);
+        void OnFinishedLoadingDocument(string fileName);
         void OnFinishedSavingDocument();
-        void OnFailedLoadingDocument(string a, int b, string c);
+        void OnFailedLoadingDocument(string fileName, int errorCode, string errorString);
         void OnFailedSavingDocument(string a, int b, string c);
-        void OnFinishedPrintingDocument(string a);
-        void OnFailedPrintingDocument(string a);
+        void OnFinishedPrintingDocument(string printJobName);
+        void OnFailedPrintingDocument(string printJobName);
         void OnAnimationsChanged();
         void OnComponentSelectionNotify2(string a, string b, int c, int d);
         void OnComponentMouseOverNotify2(string a, string b, int c, int d);
@@ -32,12 +32,12 @@ namespace EModelView
 
     public delegate void _IEModelViewControlEvents_OnComponentSelectionNotifyEventHandler(string a, int b, int c);
     public delegate void _IEModelViewControlEvents_OnComponentMouseOverNotifyEventHandler(string a, int b, int c);
-    public delegate void _IEModelViewControlEvents_OnFinishedLoadingDocumentEventHandler(string a);
+    public delegate void _IEModelViewControlEvents_OnFinishedLoadingDocumentEventHandler(string fileName);
     public delegate void _IEModelViewControlEvents_OnFinishedSavingDocumentEventHandler();
-    public delegate void _IEModelViewControlEvents_OnFailedLoadingDocumentEventHandler(string a, int b, string c);
+    public delegate void _IEModelViewControlEvents_OnFailedLoadingDocumentEventHandler(string fileName, int errorCode, string errorString);
     public delegate void _IEModelViewControlEvents_OnFailedSavingDocumentEventHandler(string a, int b, string c);
-    public delegate void _IEModelViewControlEvents_OnFinishedPrintingDocumentEventHandler(string a);
-    public delegate void _IEModelViewControlEvents_OnFailedPrintingDocumentEventHandler(string a);
+    public delegate void _IEModelViewControlEvents_OnFinishedPrintingDocumentEventHandler(string printJobName);
+    public delegate void _IEModelViewControlEvents_OnFailedPrintingDocumentEventHandler(string printJobName);
     public delegate void _IEModelViewControlEvents_OnAnimationsChangedEventHandler();
     public delegate void _IEModelViewControlEvents_OnComponentSelectionNotify2EventHandler(string a, string b, int c, int d);
     public delegate void _IEModelViewControlEvents_OnComponentMouseOverNotify2EventHandler(string a, string b, int c, int d);

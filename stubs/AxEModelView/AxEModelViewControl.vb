@@ -18,10 +18,10 @@ Public Class AxEModelViewControl
     Public Sub New()
         Dim comEvents = CType(Attribute.GetCustomAttribute(GetType(EModelView._IEModelViewControlEvents_Event), GetType(System.Runtime.InteropServices.ComEventInterfaceAttribute)), System.Runtime.InteropServices.ComEventInterfaceAttribute)
         Dim provider = CType(Activator.CreateInstance(comEvents.EventProvider, ocx), EModelView._IEModelViewControlEvents_Event)
-        provider.add_OnFinishedLoadingDocument(Sub(a) RaiseEvent OnFinishedLoadingDocument(Me, New _IEModelViewControlEvents_OnFinishedLoadingDocumentEvent(a)))
-        provider.add_OnFailedLoadingDocument(Sub(a, b, c) RaiseEvent OnFailedLoadingDocument(Me, New _IEModelViewControlEvents_OnFailedLoadingDocumentEvent(a, b, c)))
-        provider.add_OnFinishedPrintingDocument(Sub(a) RaiseEvent OnFinishedPrintingDocument(Me, New _IEModelViewControlEvents_OnFinishedPrintingDocumentEvent(a)))
-        provider.add_OnFailedPrintingDocument(Sub(a) RaiseEvent OnFailedPrintingDocument(Me, New _IEModelViewControlEvents_OnFailedPrintingDocumentEvent(a)))
+        provider.add_OnFinishedLoadingDocument(Sub(fileName) RaiseEvent OnFinishedLoadingDocument(Me, New _IEModelViewControlEvents_OnFinishedLoadingDocumentEvent(fileName)))
+        provider.add_OnFailedLoadingDocument(Sub(fileName, errorCode, errorString) RaiseEvent OnFailedLoadingDocument(Me, New _IEModelViewControlEvents_OnFailedLoadingDocumentEvent(fileName, errorCode, errorString)))
+        provider.add_OnFinishedPrintingDocument(Sub(printJobName) RaiseEvent OnFinishedPrintingDocument(Me, New _IEModelViewControlEvents_OnFinishedPrintingDocumentEvent(printJobName)))
+        provider.add_OnFailedPrintingDocument(Sub(printJobName) RaiseEvent OnFailedPrintingDocument(Me, New _IEModelViewControlEvents_OnFailedPrintingDocumentEvent(printJobName)))
     End Sub
 
     Public Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit
