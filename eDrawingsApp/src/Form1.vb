@@ -17,7 +17,7 @@ Public Class Form1
     Dim bDraftQuality As Boolean = False
     Dim bBlackWhite As Boolean = False
     Dim printScale As Double = 1.0
-    Dim bScale As Integer = 0
+    Dim nScaleType As Integer = 0
     Dim printall As Boolean = True
     Dim nStartPage As Integer = 1
     Dim nEndPage As Integer = 9999
@@ -50,7 +50,7 @@ Public Class Form1
                 Case "z"c
                     printall = Convert.ToBoolean(Convert.ToInt32(Mid(s, 3)))
                 Case "T"c
-                    bScale = Convert.ToInt32(Mid(s, 3))
+                    nScaleType = Convert.ToInt32(Mid(s, 3))
                 Case "^"c
                     paperSize = Convert.ToInt32(Mid(s, 3))
                 Case "L"c
@@ -58,7 +58,7 @@ Public Class Form1
                 Case "O"c
                     orientation = Convert.ToInt32(Mid(s, 3))
                 Case "P"c
-                    szPrinter = Convert.ToString(Mid(s, 3))
+                    szPrinter = Mid(s, 3)
             End Select
         Next
 
@@ -117,17 +117,17 @@ Public Class Form1
         If (docLoaded = 0) Then theExitCode = -2
         If (docLoaded = 1) Then
             AxEModelViewControl1.SetPageSetupOptions(orientation, paperSize, 0, 0, 1, paperSource, szPrinter, 0, 0, 0, 0)
-            Dim bBlackWhite1 As Boolean
-            ' Print5 receives the inverse of the -b flag, so b1 passes False.
+            Dim bColor As Boolean
+            ' Print5 takes a colour flag, the inverse of the -b flag, so /b1 passes False.
             If bBlackWhite = True Then
-                bBlackWhite1 = False
+                bColor = False
             Else
-                bBlackWhite1 = True
+                bColor = True
             End If
             lpszTitle = Path.GetFileName(filename)
             ' Cleared before Print5 so the wait loop below sees only this print's result.
             docPrinted = 0
-            AxEModelViewControl1.Print5(False, lpszTitle, bPrintShaded, bDraftQuality, bBlackWhite1, bScale, printScale, 0, 0, printall, nStartPage, nEndPage, "")
+            AxEModelViewControl1.Print5(False, lpszTitle, bPrintShaded, bDraftQuality, bColor, nScaleType, printScale, 0, 0, printall, nStartPage, nEndPage, "")
 
             count = 0
             Do
